@@ -327,7 +327,7 @@ Module ModWeiXin
         Dim p_SubValue1 As Integer
         Dim p_Index2 As Integer
         Dim p_TotSplititems As Integer
-        Dim p_TmpGrid As EasyGrid
+        Dim p_TmpGrid As EasyGrid.EasyGrid
         ' A template that starts with "select " is a query, so every resolved value is SQL-encoded
         ' before insertion. Unresolved placeholders are not encoded.
         Dim p_IsSql As Boolean = LCase(Left(Trim(Text), 7)) = "select "

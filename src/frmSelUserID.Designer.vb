@@ -30,7 +30,7 @@ Partial Class frmSelUserID
         Me.TreeView1 = New System.Windows.Forms.TreeView
         Me.C1DockingTabPage2 = New C1.Win.C1Command.C1DockingTabPage
         Me.BasicTreeView1 = New Easy.Win.EasyBase.BasicTreeView
-        Me.EasyGrid1 = New Easy.Win.QyWeiXin.EasyGrid
+        Me.EasyGrid1 = New Easy.Win.EasyGrid.EasyGrid
         Me.C1CommandDock1 = New C1.Win.C1Command.C1CommandDock
         Me.C1ToolBar1 = New C1.Win.C1Command.C1ToolBar
         Me.C1CommandHolder1 = New C1.Win.C1Command.C1CommandHolder
@@ -141,7 +141,7 @@ Partial Class frmSelUserID
         Me.EasyGrid1.FooterFont = New System.Drawing.Font("宋体", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(134, Byte))
         Me.EasyGrid1.FootStyleInfo = resources.GetString("EasyGrid1.FootStyleInfo")
         Me.EasyGrid1.Location = New System.Drawing.Point(0, 0)
-        Me.EasyGrid1.Modification = Easy.Win.QyWeiXin.EasyGrid.ModificationEnum.UpdateAll
+        Me.EasyGrid1.Modification = Easy.Win.EasyGrid.EasyGrid.ModificationEnum.UpdateAll
         Me.EasyGrid1.Name = "EasyGrid1"
         Me.EasyGrid1.RowNumberWidth = 32
         Me.EasyGrid1.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.ListBox
@@ -309,7 +309,7 @@ Partial Class frmSelUserID
     End Sub
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents TreeView1 As System.Windows.Forms.TreeView
-    Friend WithEvents EasyGrid1 As Easy.Win.QyWeiXin.EasyGrid
+    Friend WithEvents EasyGrid1 As Easy.Win.EasyGrid.EasyGrid
     Friend WithEvents C1DockingTab1 As C1.Win.C1Command.C1DockingTab
     Friend WithEvents C1DockingTabPage1 As C1.Win.C1Command.C1DockingTabPage
     Friend WithEvents C1DockingTabPage2 As C1.Win.C1Command.C1DockingTabPage
