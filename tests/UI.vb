@@ -20,6 +20,11 @@ Public Module UI
         Public Act As Action(Of Form)
     End Class
 
+    ' Makes row Row of the grid the current one.
+    Public Sub MakeCurrent(ByVal Grid As DataGridView, ByVal Row As Integer)
+        Grid.CurrentCell = Grid.Rows(Row).Cells(0)
+    End Sub
+
     ' A step for the next form of type T to appear.
     Public Function OnForm(Of T As Form)(ByVal Act As Action(Of T)) As [Step]
         Return New [Step] With {.Match = Function(f) TypeOf f Is T, .Act = Sub(f) Act(CType(f, T))}
@@ -34,27 +39,40 @@ Public Module UI
     End Function
 
     ' Runs Job while each step, in order, acts on the form it waits for once that form is the
-    ' newest one shown; fails if a step is never reached.
+    ' newest one shown; fails if a step is never reached. Each step has a timer of its own, since
+    ' a timer does not tick again while its own handler waits in a dialog.
     Public Sub Drive(ByVal Job As Action, ByVal ParamArray Steps() As [Step])
-        Dim pending As New Queue(Of [Step])(Steps)
+        Dim turn As Integer = 0
         Dim deadline As DateTime = Now.AddSeconds(30)
-        Dim timer As New Timer With {.Interval = 50}
-        AddHandler timer.Tick, Sub()
-                                   Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
-                                   If top Is Nothing Then Return
-                                   If pending.Count > 0 AndAlso pending.Peek().Match(top) Then
-                                       pending.Dequeue().Act(top)
-                                   ElseIf Now > deadline AndAlso top.Modal Then
-                                       top.DialogResult = DialogResult.Cancel
-                                   End If
-                               End Sub
-        timer.Start()
+        Dim failure As Exception = Nothing
+        Dim timers As New List(Of Timer)
+        For i As Integer = 0 To Steps.Length - 1
+            Dim index As Integer = i
+            Dim timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible)
+                                       If top Is Nothing OrElse turn <> index Then Return
+                                       If Steps(index).Match(top) Then
+                                           turn += 1
+                                           Try
+                                               Steps(index).Act(top)
+                                           Catch ex As Exception
+                                               failure = If(failure, ex)
+                                               top.Close()
+                                           End Try
+                                       ElseIf Now > deadline AndAlso top.Modal Then
+                                           top.DialogResult = DialogResult.Cancel
+                                       End If
+                                   End Sub
+            timers.Add(timer)
+            timer.Start()
+        Next
         Try
             Job()
         Finally
-            timer.Stop()
-            timer.Dispose()
+            timers.ForEach(Sub(t) t.Dispose())
         End Try
-        Assert.Empty(pending)
+        If failure IsNot Nothing Then Throw New Exception("a step failed", failure)
+        Assert.Equal(Steps.Length, turn)
     End Sub
 End Module
