@@ -36,7 +36,7 @@ Friend Class frmSelUserID
         ' skip the query.
         If e.Node.FirstNode.Name = "" Then
             e.Node.FirstNode.Remove()
-            Dim dt As DataTable = Cnn.GetDataTable("Select FGroupID,FGroupName from t_weixin_usergroup where FParentID=" & e.Node.Name & " Order By FIndex")
+            Dim dt As DataTable = Cnn.GetDataTable("Select FGroupID,FGroupName from t_weixin_usergroup where FAppID='" & Replace(AppID, "'", "''") & "' And FParentID=" & e.Node.Name & " Order By FIndex")
             For Each row As DataRow In dt.Rows
                 e.Node.Nodes.Add(row("FGroupID"), row("FGroupName")).Nodes.Add("")
             Next
