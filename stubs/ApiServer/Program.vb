@@ -22,7 +22,7 @@ Module Program
                 answer = "{""errcode"":404,""errmsg"":""not found""}"
             Else
                 Dim body As String = New StreamReader(ctx.Request.InputStream, Encoding.UTF8).ReadToEnd()
-                answer = Answer(body)
+                answer = Reply(body)
             End If
             Dim bytes() As Byte = Encoding.UTF8.GetBytes(answer)
             ctx.Response.ContentType = "application/json; charset=utf-8"
@@ -32,7 +32,7 @@ Module Program
     End Sub
 
     ' A message names a type, an agent and at least one receiver.
-    Private Function Answer(ByVal Body As String) As String
+    Private Function Reply(ByVal Body As String) As String
         Try
             Dim msg As JObject = JObject.Parse(Body)
             If msg("msgtype") Is Nothing OrElse msg("agentid") Is Nothing Then Return "{""errcode"":40008,""errmsg"":""invalid message type""}"
