@@ -16,7 +16,7 @@ Insert Into t_WeiXin_Scheme(FSchemeID,FSchemeName,FDataID,FCreateWhen,FCommandNa
 ('S01','保存通知','SO','Save','',1,0,'wxcorpa',2,'zhangsan,party:2,tag:1,@all','','','订单[FBillNo]已保存：客户[FCustomer]，明细[Entry.FItemName+×+FQty]，首行[Entry.1.FItemName]，日期[@date]，[备注]'),
 ('S02','一审通过','SO','Check1','',1,0,'wxcorpa',1,'select FUserID from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID=[FEmpID]','select FName from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID=[FEmpID]','[FCustomer]','订单[FBillNo]已通过一审'),
 ('S03','一审退回','SO','Return1','',1,0,'wxcorpa',1,'select FUserID from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID=[FEmpID]','','','订单[FBillNo]一审被退回'),
-('S04','反审核','SO','UnCheck1','',1,0,'wxcorpa',1,'select FBoundERPItemID,FUserID from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID>0','select FItemID,FName from t_item where FItemClassID=1','select i.FItemID,g.FName from t_item i inner join t_item g on i.FParentID=g.FItemID','订单[FBillNo]已反审核'),
+('S04','反审核','SO','UnCheck1','',1,0,'wxcorpa',1,'select FBoundERPItemID,FUserID from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID>0 order by FBoundERPItemID','select FItemID,FName from t_item where FItemClassID=1','select i.FItemID,g.FName from t_item i inner join t_item g on i.FParentID=g.FItemID','订单[FBillNo]已反审核'),
 ('S05','催办','SO','CommandClick','催办',1,1,'wxcorpa',1,'lisi','李四','','请尽快处理订单[FBillNo]，回复1同意'),
 ('S06','终审通知','SO','Check2','',1,0,'wxcorpb',1000001,'chenqi','陈七','','订单[FBillNo]已终审，金额[FAmount]'),
 ('O01','审批通过','SO','OAExamineFinal','',1,0,'wxcorpa',1,'select FUserID from t_weixin_qyusers where FAppID=''wxcorpa'' and FBoundERPItemID=@OA_ReceiveEmpID','','','您提交的订单[FBillNo]已审批通过'),

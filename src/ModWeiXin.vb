@@ -365,8 +365,8 @@ Module ModWeiXin
                                     p_SubStr = Mid(p_SubStr, p_AC + 1)
                                 End If
                                 ' A row index of 0, or no index, takes every row, joined by
-                                ' spaces. Example: "[Lines.Qty+pcs]" over two rows with Qty 3 and
-                                ' 5 gives "3pcs 5pcs".
+                                ' spaces; an index n from 1 takes the n-th row. Example:
+                                ' "[Lines.Qty+pcs]" over two rows with Qty 3 and 5 gives "3pcs 5pcs".
                                 If p_SubValue1 = 0 Then
                                     For p_SubValue1 = 0 To p_TmpGrid.Rows.Count - 1
                                         If p_SubValue1 > 0 Then
@@ -392,7 +392,7 @@ Module ModWeiXin
                                         p_SubValue2 = EasyFC.GetSubString(p_SubStr, "+", p_Index2)
                                         p_AC = p_TmpGrid.Cols.IndexOf(p_SubValue2, False)
                                         If p_AC >= 0 Then
-                                            p_Value = p_Value & p_TmpGrid.Item(p_SubValue1, p_AC)
+                                            p_Value = p_Value & p_TmpGrid.Item(p_SubValue1 - 1, p_AC)
                                         Else
                                             p_Value = p_Value & p_SubValue2
                                         End If
@@ -412,6 +412,9 @@ Module ModWeiXin
                     p_Value = EasyFC.SQLEncode(p_Value)
                 End If
                 Text = Left(Text, p_StartIndex - 1) & p_Value & Mid(Text, p_LastIndex + 1)
+            Else
+                ' No "]" follows, so nothing further can be expanded.
+                Exit Do
             End If
             ' The search resumes just past the inserted value, so brackets inside a field value or
             ' inside an unresolved placeholder are never expanded again.
