@@ -192,6 +192,7 @@ Namespace Easy.Win.EasyGrid
                     Next
                     FilterBoxes.Clear()
                 End If
+                ColumnHeadersDefaultCellStyle.Alignment = If(value, DataGridViewContentAlignment.TopLeft, DataGridViewContentAlignment.MiddleLeft)
                 PlaceFilterBoxes()
                 ApplyFilter()
             End Set
