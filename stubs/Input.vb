@@ -84,7 +84,7 @@ Namespace Easy.Win.Input
                     rdo.Checked = rdo.Tag = _Value
                     AddHandler rdo.CheckedChanged, AddressOf Radio_CheckedChanged
                     Controls.Add(rdo)
-                    x += TextRenderer.MeasureText(rdo.Text, Font).Width + 32
+                    x += 100
                 Next
             End Set
         End Property
