@@ -20,8 +20,8 @@ Module ModWeiXin
     Private Sub SendMsgText(ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserID As String, ByVal Msg As String)
         SenderAgent = Cnn.GetSingleValue("Select FSenderAgent from t_weixin Where FType=1 And FAppID='" & EasyFC.SQLEncode(AppID) & "'")
         If SenderAgent = "service" Then
-            If Cnn.GetSingleValue("Select count(*) from t_WeiXin_New Where FAppID='" & EasyFC.SQLEncode(AppID) & "' And FAgentID=" & AgentID & " And FToWXUserType=0 And FToWXUserID='" & EasyFC.SQLEncode(ToWXUserID) & "' And FContent='" & EasyFC.SQLEncode(Msg) & "'") = 0 Then
-                Cnn.Execute("Insert Into t_WeiXin_New(FMsgID,FAppID,FAgentID,FToWXUserType,FToWXUserID,FContent,FSchemeID,FSrcModule,FCreateTime)Values(newid(),'" & EasyFC.SQLEncode(AppID) & "'," & AgentID & ",0,'" & EasyFC.SQLEncode(ToWXUserID) & "','" & EasyFC.SQLEncode(Msg) & "','','',getdate())")
+            If Cnn.GetSingleValue("Select count(*) from t_WeiXin_New Where FAppID='" & EasyFC.SQLEncode(AppID) & "' And FAgentID=" & AgentID & " And FToWXUserType=0 And FToWXUserID='" & EasyFC.SQLEncode(ToWXUserID) & "' And FContent='text:text:" & EasyFC.SQLEncode(Msg) & "'") = 0 Then
+                Cnn.Execute("Insert Into t_WeiXin_New(FMsgID,FAppID,FAgentID,FToWXUserType,FToWXUserID,FContent,FSchemeID,FSrcModule,FCreateTime)Values(newid(),'" & EasyFC.SQLEncode(AppID) & "'," & AgentID & ",0,'" & EasyFC.SQLEncode(ToWXUserID) & "','text:text:" & EasyFC.SQLEncode(Msg) & "','','',getdate())")
             End If
         Else
             Dim Util As Easy.QyWeiXin.Util = New Util(AppID)
@@ -120,8 +120,8 @@ Module ModWeiXin
         If Content = "" Then Exit Sub
         SenderAgent = Cnn.GetSingleValue("Select FSenderAgent from t_weixin Where FType=1 And FAppID='" & EasyFC.SQLEncode(AppID) & "'")
         If SenderAgent = "service" Then
-            If Cnn.GetSingleValue("Select count(*) from t_WeiXin_New Where FAppID='" & EasyFC.SQLEncode(AppID) & "' And FAgentID=" & AgentID & " And FToWXUserType=" & ToWXUserType & " And FToWXUserID='" & EasyFC.SQLEncode(ToWXUserID) & "' And FContent='" & EasyFC.SQLEncode(Content) & "'") = 0 Then
-                Cnn.Execute("Insert Into t_WeiXin_New(FMsgID,FAppID,FAgentID,FToWXUserType,FToWXUserID,FContent,FSchemeID,FSrcModule,FCreateTime)Values(newid(),'" & EasyFC.SQLEncode(AppID) & "'," & AgentID & "," & ToWXUserType & ",'" & EasyFC.SQLEncode(ToWXUserID) & "','" & EasyFC.SQLEncode(Content) & "','','',getdate())")
+            If Cnn.GetSingleValue("Select count(*) from t_WeiXin_New Where FAppID='" & EasyFC.SQLEncode(AppID) & "' And FAgentID=" & AgentID & " And FToWXUserType=" & ToWXUserType & " And FToWXUserID='" & EasyFC.SQLEncode(ToWXUserID) & "' And FContent='text:text:" & EasyFC.SQLEncode(Content) & "'") = 0 Then
+                Cnn.Execute("Insert Into t_WeiXin_New(FMsgID,FAppID,FAgentID,FToWXUserType,FToWXUserID,FToName,FToCorp,FContent,FSchemeID,FSrcModule,FCreateTime)Values(newid(),'" & EasyFC.SQLEncode(AppID) & "'," & AgentID & "," & ToWXUserType & ",'" & EasyFC.SQLEncode(ToWXUserID) & "','" & EasyFC.SQLEncode(ToName) & "','" & EasyFC.SQLEncode(ToCorp) & "','text:text:" & EasyFC.SQLEncode(Content) & "','','',getdate())")
             End If
         Else
             Dim Util As Easy.QyWeiXin.Util = New Easy.QyWeiXin.Util(AppID)

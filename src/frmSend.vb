@@ -99,6 +99,7 @@ Friend Class frmSend
                 End If
             Next
         End If
+        dlg.Dispose()
     End Sub
 
     Private Sub btnRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemove.Click

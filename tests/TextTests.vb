@@ -34,7 +34,9 @@ Public Class TextTests
         wx.SendWeiXinText(2, "zhangsan", "开会")
         wx.SendWeiXinText("lisi", "")
         wx.SendWeiXinText("", "开会")
-        Assert.Equal({"0|zhangsan|||text:text:开会"}, Queued(Cnn))
+        ModWeiXin.SendWeiXinText("wxcorpa", 1, 1, "2", "销售部", "总部", "a:b")
+        ModWeiXin.SendWeiXinText("wxcorpa", 1, 1, "2", "销售部", "总部", "a:b")
+        Assert.Equal({"0|zhangsan|||text:text:开会", "1|2|销售部|总部|text:text:a:b"}, Queued(Cnn))
         Assert.Equal("wxcorpa", Cnn.GetSingleValue("Select FAppID from t_WeiXin_New Where FAgentID=2"))
     End Sub
 
