@@ -2,7 +2,7 @@ Friend Class frmSelUserID
 
     Friend AppID As String
 
-    Private Sub frmSelOpenID_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmSelUserID_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         EasyUser.SetSkin(Me)
         ' This key must match the one in cmdGridSet_Click, or saved grid settings won't be
         ' reloaded.

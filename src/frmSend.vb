@@ -77,7 +77,7 @@ Friend Class frmSend
         End Set
     End Property
 
-    Private Sub rdoReceiverType_ValueChanged(ByVal sender As Object, ByVal e As Easy.Win.Input.ValueChangedEventArgs) Handles rdoToObjType.ValueChanged
+    Private Sub rdoToObjType_ValueChanged(ByVal sender As Object, ByVal e As Easy.Win.Input.ValueChangedEventArgs) Handles rdoToObjType.ValueChanged
         ' Both panels sit at the same location, so exactly one is shown for value 0 or 1.
         Me.pnlReceiverOpenID.Visible = e.NewValue = 0
         Me.pnlReceiveGroup.Visible = e.NewValue = 1
