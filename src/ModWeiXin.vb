@@ -112,7 +112,7 @@ Module ModWeiXin
             Wei.agentid = AgentID
             Wei.touser = ToWXUserID
             Wei.text.content = Content
-            Util.SendMessage(CType(Wei, Easy.QyWeiXin.SendBaseMessage))
+            Util.SendMessage(Wei)
         End If
     End Sub
     Public Sub SendWeiXinText(ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserType As Int16, ByVal ToWXUserID As String, ByVal ToName As String, ByVal ToCorp As String, ByVal Content As String)
@@ -139,7 +139,7 @@ Module ModWeiXin
                     Wei.touser = "@all"
             End Select
             Wei.text.content = Content
-            Util.SendMessage(CType(Wei, Easy.QyWeiXin.SendBaseMessage))
+            Util.SendMessage(Wei)
             Util = Nothing
         End If
     End Sub

@@ -172,12 +172,12 @@ Friend Class frmSend
                     Next
                 ElseIf Me.rdoToObjType.Value = 1 AndAlso Me.gridReceiveGroup.Rows.Count > 0 Then
                     For j As Integer = 0 To Me.gridReceiveGroup.Rows.Count - 1
-                        Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.ItemValue(i)), CShort(1), CStr(Me.gridReceiveGroup(j, "FGroupID")), CStr(Me.gridReceiveGroup(j, "FGroupName")), "", strRespMsg)
+                        Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.ItemValue(i)), 1, CStr(Me.gridReceiveGroup(j, "FGroupID")), CStr(Me.gridReceiveGroup(j, "FGroupName")), "", strRespMsg)
                     Next
                 Else
                     ' With no listed receivers for the chosen type, the message goes to "@all"
                     ' instead. This happens both here and in the single-app branch below.
-                    Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.ItemValue(i)), CShort(3), "@all", "", "", strRespMsg)
+                    Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.ItemValue(i)), 3, "@all", "", "", strRespMsg)
                 End If
             Next
         ElseIf Me.rdoToObjType.Value = 0 AndAlso Me.gridReceiveUserID.Rows.Count > 0 Then
@@ -186,10 +186,10 @@ Friend Class frmSend
             Next
         ElseIf Me.rdoToObjType.Value = 1 AndAlso Me.gridReceiveGroup.Rows.Count > 0 Then
             For j As Integer = 0 To Me.gridReceiveGroup.Rows.Count - 1
-                Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.SelectedValue), CShort(1), CStr(Me.gridReceiveGroup(j, "FGroupID")), CStr(Me.gridReceiveGroup(j, "FGroupName")), "", strRespMsg)
+                Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.SelectedValue), 1, CStr(Me.gridReceiveGroup(j, "FGroupID")), CStr(Me.gridReceiveGroup(j, "FGroupName")), "", strRespMsg)
             Next
         Else
-            Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.SelectedValue), CShort(3), "@all", "", "", strRespMsg)
+            Call SendWeiXinMsg(CStr(Me.cmbAppID.SelectedValue), CInt(Me.cmbAgent.SelectedValue), 3, "@all", "", "", strRespMsg)
         End If
 
         MsgBox("消息已成功委托服务器进行发送！", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "提示")
