@@ -144,7 +144,7 @@ Module ModWeiXin
         End If
     End Sub
     Private Sub SendWeiXin(ByVal SchemeID As String, ByVal ReplyProc As Boolean, ByVal ProcItemID As Integer, ByVal ProcUserID As String, ByVal ReplyKeys As String, ByVal SrcModule As String, ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserID As String, ByVal ToName As String, ByVal ToCorp As String, ByVal Content As String, Optional ByVal Prompt As Boolean = False)
-        Dim ToTempSplitString() As String
+        Dim ToWXUserIDs() As String
         If ToWXUserID = "" Then Exit Sub
         If Content = "" Then Exit Sub
         ' A reply-tracking scheme queues with its scheme, process and reply-key fields only when
@@ -167,40 +167,36 @@ Module ModWeiXin
                     End If
                 End If
             Else
-                ToTempSplitString = Split(ToWXUserID, ",")
-                Dim TotSplititems2 As Integer
-                TotSplititems2 = ToTempSplitString.Length - 1
-                Dim Index2 As Integer
+                ToWXUserIDs = Split(ToWXUserID, ",")
+                Dim Index As Integer
 
-                For Index2 = 0 To TotSplititems2
-                    If LCase(Left(ToTempSplitString(Index2), 6)) = "party:" Then
+                For Index = 0 To ToWXUserIDs.Length - 1
+                    If LCase(Left(ToWXUserIDs(Index), 6)) = "party:" Then
                         ' Mid from 7 and from 5 drops the "party:" and "tag:" prefixes, which are
                         ' 6 and 4 characters long.
-                        SendWeiXinMsg(AppID, AgentID, 1, Mid(ToTempSplitString(Index2), 7), ToName, ToCorp, Content)
-                    ElseIf LCase(Left(ToTempSplitString(Index2), 4)) = "tag:" Then
-                        SendWeiXinMsg(AppID, AgentID, 2, Mid(ToTempSplitString(Index2), 5), ToName, ToCorp, Content)
-                    ElseIf LCase(ToTempSplitString(Index2)) = "@all" Then
-                        SendWeiXinMsg(AppID, AgentID, 3, ToTempSplitString(Index2), ToName, ToCorp, Content)
+                        SendWeiXinMsg(AppID, AgentID, 1, Mid(ToWXUserIDs(Index), 7), ToName, ToCorp, Content)
+                    ElseIf LCase(Left(ToWXUserIDs(Index), 4)) = "tag:" Then
+                        SendWeiXinMsg(AppID, AgentID, 2, Mid(ToWXUserIDs(Index), 5), ToName, ToCorp, Content)
+                    ElseIf LCase(ToWXUserIDs(Index)) = "@all" Then
+                        SendWeiXinMsg(AppID, AgentID, 3, ToWXUserIDs(Index), ToName, ToCorp, Content)
                     Else
-                        SendWeiXinMsg(AppID, AgentID, ToTempSplitString(Index2), ToName, ToCorp, Content)
+                        SendWeiXinMsg(AppID, AgentID, ToWXUserIDs(Index), ToName, ToCorp, Content)
                     End If
                 Next
             End If
         Else
-            ToTempSplitString = Split(ToWXUserID, ",")
-            Dim TotSplititems1 As Integer
-            TotSplititems1 = ToTempSplitString.Length - 1
-            Dim Index1 As Integer
+            ToWXUserIDs = Split(ToWXUserID, ",")
+            Dim Index As Integer
 
-            For Index1 = 0 To TotSplititems1
-                If LCase(Left(ToTempSplitString(Index1), 6)) = "party:" Then
-                    SendWeiXinMsg(AppID, AgentID, 1, Mid(ToTempSplitString(Index1), 7), ToName, ToCorp, Content)
-                ElseIf LCase(Left(ToTempSplitString(Index1), 4)) = "tag:" Then
-                    SendWeiXinMsg(AppID, AgentID, 2, Mid(ToTempSplitString(Index1), 5), ToName, ToCorp, Content)
-                ElseIf LCase(ToTempSplitString(Index1)) = "@all" Then
-                    SendWeiXinMsg(AppID, AgentID, 3, ToTempSplitString(Index1), ToName, ToCorp, Content)
+            For Index = 0 To ToWXUserIDs.Length - 1
+                If LCase(Left(ToWXUserIDs(Index), 6)) = "party:" Then
+                    SendWeiXinMsg(AppID, AgentID, 1, Mid(ToWXUserIDs(Index), 7), ToName, ToCorp, Content)
+                ElseIf LCase(Left(ToWXUserIDs(Index), 4)) = "tag:" Then
+                    SendWeiXinMsg(AppID, AgentID, 2, Mid(ToWXUserIDs(Index), 5), ToName, ToCorp, Content)
+                ElseIf LCase(ToWXUserIDs(Index)) = "@all" Then
+                    SendWeiXinMsg(AppID, AgentID, 3, ToWXUserIDs(Index), ToName, ToCorp, Content)
                 Else
-                    SendWeiXinMsg(AppID, AgentID, ToTempSplitString(Index1), ToName, ToCorp, Content)
+                    SendWeiXinMsg(AppID, AgentID, ToWXUserIDs(Index), ToName, ToCorp, Content)
                 End If
             Next
         End If
