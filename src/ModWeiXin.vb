@@ -54,11 +54,11 @@ Module ModWeiXin
         Else
             Dim Util As Easy.QyWeiXin.Util = New Easy.QyWeiXin.Util(AppID)
             Util.Connection = Cnn
-            Dim Wei As Easy.QyWeiXin.SendBaseMessage
-            Wei = Util.BuildSendMsg(Msg, UserID, "")
-            Wei.agentid = AgentID
-            Wei.touser = ToWXUserID
-            Util.SendMessage(Wei)
+            Dim WXMsg As Easy.QyWeiXin.SendBaseMessage
+            WXMsg = Util.BuildSendMsg(Msg, UserID, "")
+            WXMsg.agentid = AgentID
+            WXMsg.touser = ToWXUserID
+            Util.SendMessage(WXMsg)
         End If
     End Sub
     ''' <summary>
@@ -76,22 +76,22 @@ Module ModWeiXin
         Else
             Dim Util As Easy.QyWeiXin.Util = New Easy.QyWeiXin.Util(AppID)
             Util.Connection = Cnn
-            Dim Wei As Easy.QyWeiXin.SendBaseMessage
-            Wei = Util.BuildSendMsg(Msg, UserID, "")
-            Wei.agentid = AgentID
+            Dim WXMsg As Easy.QyWeiXin.SendBaseMessage
+            WXMsg = Util.BuildSendMsg(Msg, UserID, "")
+            WXMsg.agentid = AgentID
             Select Case ToWXUserType
                 Case 0
-                    Wei.touser = ToWXUserID
+                    WXMsg.touser = ToWXUserID
                 Case 1
-                    Wei.toparty = ToWXUserID
+                    WXMsg.toparty = ToWXUserID
                 Case 2
-                    Wei.totag = ToWXUserID
+                    WXMsg.totag = ToWXUserID
                 ' For type 3, ToWXUserID is ignored on a direct send, but it must still be
                 ' non-empty to pass the check above.
                 Case 3
-                    Wei.touser = "@all"
+                    WXMsg.touser = "@all"
             End Select
-            Util.SendMessage(Wei)
+            Util.SendMessage(WXMsg)
             Util = Nothing
         End If
     End Sub
@@ -108,11 +108,11 @@ Module ModWeiXin
         Else
             Dim Util As Easy.QyWeiXin.Util = New Easy.QyWeiXin.Util(AppID)
             Util.Connection = Cnn
-            Dim Wei As New Easy.QyWeiXin.SendTextMessage
-            Wei.agentid = AgentID
-            Wei.touser = ToWXUserID
-            Wei.text.content = Content
-            Util.SendMessage(Wei)
+            Dim WXMsg As New Easy.QyWeiXin.SendTextMessage
+            WXMsg.agentid = AgentID
+            WXMsg.touser = ToWXUserID
+            WXMsg.text.content = Content
+            Util.SendMessage(WXMsg)
         End If
     End Sub
     Public Sub SendWeiXinText(ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserType As Int16, ByVal ToWXUserID As String, ByVal ToName As String, ByVal ToCorp As String, ByVal Content As String)
@@ -126,20 +126,20 @@ Module ModWeiXin
         Else
             Dim Util As Easy.QyWeiXin.Util = New Easy.QyWeiXin.Util(AppID)
             Util.Connection = Cnn
-            Dim Wei As New Easy.QyWeiXin.SendTextMessage
-            Wei.agentid = AgentID
+            Dim WXMsg As New Easy.QyWeiXin.SendTextMessage
+            WXMsg.agentid = AgentID
             Select Case ToWXUserType
                 Case 0
-                    Wei.touser = ToWXUserID
+                    WXMsg.touser = ToWXUserID
                 Case 1
-                    Wei.toparty = ToWXUserID
+                    WXMsg.toparty = ToWXUserID
                 Case 2
-                    Wei.totag = ToWXUserID
+                    WXMsg.totag = ToWXUserID
                 Case 3
-                    Wei.touser = "@all"
+                    WXMsg.touser = "@all"
             End Select
-            Wei.text.content = Content
-            Util.SendMessage(Wei)
+            WXMsg.text.content = Content
+            Util.SendMessage(WXMsg)
             Util = Nothing
         End If
     End Sub
