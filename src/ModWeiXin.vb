@@ -319,10 +319,9 @@ Module ModWeiXin
         Dim p_Item As Object
         Dim p_Value As String
         Dim p_AC As Integer
-        Dim p_SubStr, p_SubValue2 As String
-        Dim p_SubValue1 As Integer
-        Dim p_Index2 As Integer
-        Dim p_TotSplititems As Integer
+        Dim p_SubStr, p_Part As String
+        Dim p_RowIndex As Integer
+        Dim p_PartIndex As Integer
         Dim p_TmpGrid As EasyGrid.EasyGrid
         ' A template that starts with "select " is a query, so every resolved value is SQL-encoded
         ' before insertion. Unresolved placeholders are not encoded.
@@ -354,43 +353,41 @@ Module ModWeiXin
                             p_TmpGrid = dw.Grid(Left(p_FieldName, p_AC - 1))
                             If p_TmpGrid IsNot Nothing Then
                                 p_SubStr = Mid(p_FieldName, p_AC + 1)
-                                p_SubValue1 = 0
+                                p_RowIndex = 0
                                 p_AC = InStr(p_SubStr, ".")
                                 If p_AC > 0 Then
-                                    p_SubValue1 = Val(Left(p_SubStr, p_AC - 1))
+                                    p_RowIndex = Val(Left(p_SubStr, p_AC - 1))
                                     p_SubStr = Mid(p_SubStr, p_AC + 1)
                                 End If
                                 ' A row index of 0, or no index, takes every row, joined by
                                 ' spaces; an index n from 1 takes the n-th row. Example:
                                 ' "[Lines.Qty+pcs]" over two rows with Qty 3 and 5 gives "3pcs 5pcs".
-                                If p_SubValue1 = 0 Then
-                                    For p_SubValue1 = 0 To p_TmpGrid.Rows.Count - 1
-                                        If p_SubValue1 > 0 Then
+                                If p_RowIndex = 0 Then
+                                    For p_RowIndex = 0 To p_TmpGrid.Rows.Count - 1
+                                        If p_RowIndex > 0 Then
                                             p_Value = p_Value & " "
                                         End If
                                         ' Parts joined by "+" are read in order. A part naming a
                                         ' column gives that cell, and any other part is copied as
                                         ' literal text.
-                                        p_TotSplititems = EasyFC.GetSubStringN(p_SubStr, "+")
-                                        For p_Index2 = 1 To p_TotSplititems
-                                            p_SubValue2 = EasyFC.GetSubString(p_SubStr, "+", p_Index2)
-                                            p_AC = p_TmpGrid.Cols.IndexOf(p_SubValue2, False)
+                                        For p_PartIndex = 1 To EasyFC.GetSubStringN(p_SubStr, "+")
+                                            p_Part = EasyFC.GetSubString(p_SubStr, "+", p_PartIndex)
+                                            p_AC = p_TmpGrid.Cols.IndexOf(p_Part, False)
                                             If p_AC >= 0 Then
-                                                p_Value = p_Value & p_TmpGrid.Item(p_SubValue1, p_AC)
+                                                p_Value = p_Value & p_TmpGrid.Item(p_RowIndex, p_AC)
                                             Else
-                                                p_Value = p_Value & p_SubValue2
+                                                p_Value = p_Value & p_Part
                                             End If
                                         Next
                                     Next
                                 Else
-                                    p_TotSplititems = EasyFC.GetSubStringN(p_SubStr, "+")
-                                    For p_Index2 = 1 To p_TotSplititems
-                                        p_SubValue2 = EasyFC.GetSubString(p_SubStr, "+", p_Index2)
-                                        p_AC = p_TmpGrid.Cols.IndexOf(p_SubValue2, False)
+                                    For p_PartIndex = 1 To EasyFC.GetSubStringN(p_SubStr, "+")
+                                        p_Part = EasyFC.GetSubString(p_SubStr, "+", p_PartIndex)
+                                        p_AC = p_TmpGrid.Cols.IndexOf(p_Part, False)
                                         If p_AC >= 0 Then
-                                            p_Value = p_Value & p_TmpGrid.Item(p_SubValue1 - 1, p_AC)
+                                            p_Value = p_Value & p_TmpGrid.Item(p_RowIndex - 1, p_AC)
                                         Else
-                                            p_Value = p_Value & p_SubValue2
+                                            p_Value = p_Value & p_Part
                                         End If
                                     Next
                                 End If
