@@ -529,19 +529,19 @@ Module ModWeiXin
                 ' The refer data holds two sections split by a double tab, each a tab-separated
                 ' list: codes first, labels second. The code list needs at least as many entries
                 ' as the label list.
-                Dim CurReferOrg1() As String = Split(EasyFC.GetSubString(CurReferOrg, vbTab & vbTab, 1), vbTab)
-                Dim CurReferOrg2() As String = Split(EasyFC.GetSubString(CurReferOrg, vbTab & vbTab, 2), vbTab)
-                Dim TotRefers As Integer = CurReferOrg2.Length - 1
+                Dim ReferOrgCodes() As String = Split(EasyFC.GetSubString(CurReferOrg, vbTab & vbTab, 1), vbTab)
+                Dim ReferOrgLabels() As String = Split(EasyFC.GetSubString(CurReferOrg, vbTab & vbTab, 2), vbTab)
+                Dim TotRefers As Integer = ReferOrgLabels.Length - 1
                 For ri = 0 To TotRefers
                     ' Each refer gets a letter starting from A. Example: labels Sales and Finance
                     ' with codes 7 and 9 give WXRef "(A-Sales,B-Finance)" and RefCodes "A,B", a
                     ' tab, then "7,9".
-                    WXRef = WXRef & IIf(ri > 0, ",", "") & Chr(Asc("A") + ri) & "-" & CurReferOrg2(ri)
+                    WXRef = WXRef & IIf(ri > 0, ",", "") & Chr(Asc("A") + ri) & "-" & ReferOrgLabels(ri)
                     RefCodes = RefCodes & IIf(ri > 0, ",", "") & Chr(Asc("A") + ri)
                 Next
                 RefCodes = RefCodes & vbTab
                 For ri = 0 To TotRefers
-                    RefCodes = RefCodes & IIf(ri > 0, ",", "") & CurReferOrg1(ri)
+                    RefCodes = RefCodes & IIf(ri > 0, ",", "") & ReferOrgCodes(ri)
                 Next
                 WXRef = "(" & WXRef & ")"
             End If
