@@ -201,7 +201,7 @@ Module ModWeiXin
             Next
         End If
     End Sub
-    Private Sub SendWeiXin_Set2(ByVal SchemeID As String, ByVal ReplyProc As Boolean, ByVal ProcItemID As Integer, ByVal ProcUserID As String, ByVal ReplyKeys As String, ByVal SrcModule As String, ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserID As String, ByVal ToNameSet As String, ByVal ToCorpSet As String, ByVal Content As String, Optional ByVal Prompt As Boolean = False)
+    Private Sub SendWeiXin_SetNameCorp(ByVal SchemeID As String, ByVal ReplyProc As Boolean, ByVal ProcItemID As Integer, ByVal ProcUserID As String, ByVal ReplyKeys As String, ByVal SrcModule As String, ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserID As String, ByVal ToNameSet As String, ByVal ToCorpSet As String, ByVal Content As String, Optional ByVal Prompt As Boolean = False)
         Dim LToName As String
         ' Name and corp settings that start with "select " are run as scalar queries. Anything
         ' else is used as the text itself.
@@ -226,13 +226,13 @@ Module ModWeiXin
     Private Sub SendWeiXin_Set(ByVal SchemeID As String, ByVal ReplyProc As Boolean, ByVal ProcItemID As Integer, ByVal ProcUserID As String, ByVal ReplyKeys As String, ByVal SrcModule As String, ByVal AppID As String, ByVal AgentID As Integer, ByVal ToWXUserIDSet As String, ByVal ToNameSet As String, ByVal ToCorpSet As String, ByVal Content As String, Optional ByVal Prompt As Boolean = False)
         Dim DT As DataTable
         If LCase(Left(Trim(ToWXUserIDSet), 7)) <> "select " Then
-            SendWeiXin_Set2(SchemeID, ReplyProc, ProcItemID, ProcUserID, ReplyKeys, SrcModule, AppID, AgentID, ToWXUserIDSet, ToNameSet, ToCorpSet, Content, Prompt)
+            SendWeiXin_SetNameCorp(SchemeID, ReplyProc, ProcItemID, ProcUserID, ReplyKeys, SrcModule, AppID, AgentID, ToWXUserIDSet, ToNameSet, ToCorpSet, Content, Prompt)
         Else
             DT = Cnn.GetDataTable(ToWXUserIDSet)
             Dim Row As DataRow
             If DT.Columns.Count = 1 Then
                 For Each Row In DT.Rows
-                    SendWeiXin_Set2(SchemeID, ReplyProc, ProcItemID, ProcUserID, ReplyKeys, SrcModule, AppID, AgentID, Row(0), ToNameSet, ToCorpSet, Content, Prompt)
+                    SendWeiXin_SetNameCorp(SchemeID, ReplyProc, ProcItemID, ProcUserID, ReplyKeys, SrcModule, AppID, AgentID, Row(0), ToNameSet, ToCorpSet, Content, Prompt)
                 Next
             Else
                 Dim DTName As DataTable
